@@ -41,5 +41,6 @@ for _ in $(seq 120); do
     curl -s -o /dev/null -w '%{http_code}' http://127.0.0.1:8080/login.aspx | grep -q 200 && break
     sleep 1
 done
+curl -sf -o /dev/null http://127.0.0.1:8080/login.aspx || { echo "The site did not start: see .run/fastcgi.log" >&2; exit 1; }
 echo "Site started. Sign in with, for example:"
 echo "http://127.0.0.1:8080/login.aspx?UserID=alice&PasswordListID=1&PasswordList=Servers&PasswordStrengthPolicyID=1&ScreenResolution=1920x1080&PassiveNode=False&UserCultureInfo=&CultureInfo=en-US&HideFieldsRequestAccess=False:False:False&Notes_Visible=True&PasswordMaskingLength=0&ReturnUrl=/passwords/shared/requestpasswords.aspx"
