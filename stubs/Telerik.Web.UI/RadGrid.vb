@@ -254,12 +254,12 @@ Namespace Telerik.Web.UI
         End Sub
 
         Private Sub RenderFilterRow(writer As HtmlTextWriter, shown As GridTemplateColumn())
+            Dim postBack As String = Page.ClientScript.GetPostBackEventReference(Me, "Filter")
             writer.AddAttribute("class", "rgFilterRow")
             writer.RenderBeginTag("tr")
             For Each column As GridTemplateColumn In shown
                 writer.RenderBeginTag("td")
                 If column.AllowFiltering Then
-                    Dim postBack As String = Page.ClientScript.GetPostBackEventReference(Me, "Filter")
                     writer.AddAttribute("type", "text")
                     writer.AddAttribute("name", UniqueID & "$Filter$" & column.UniqueName)
                     writer.AddAttribute("value", column.CurrentFilterValue)
@@ -280,7 +280,8 @@ Namespace Telerik.Web.UI
         End Sub
 
         Private Sub RenderPager(writer As HtmlTextWriter, columnCount As Integer)
-            Dim pageCount As Integer = Math.Max(1, Math.Ceiling(If(ViewState("RowCount"), 0) / PageSize))
+            Dim rowCount As Integer = If(ViewState("RowCount"), 0)
+            Dim pageCount As Integer = Math.Max(1, Math.Ceiling(rowCount / PageSize))
             writer.Write("<tfoot><tr class=""rgPager""><td colspan=""" & columnCount & """>Page ")
             For i As Integer = 0 To pageCount - 1
                 If i = CurrentPageIndex Then
@@ -289,7 +290,7 @@ Namespace Telerik.Web.UI
                     writer.Write("<a href=""" & Page.ClientScript.GetPostBackClientHyperlink(Me, "Page$" & i) & """>" & (i + 1) & "</a> ")
                 End If
             Next
-            writer.Write("of " & pageCount & ", " & If(ViewState("RowCount"), 0) & " items</td></tr></tfoot>")
+            writer.Write("of " & pageCount & ", " & rowCount & " items</td></tr></tfoot>")
         End Sub
 
     End Class
