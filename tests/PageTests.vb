@@ -110,6 +110,21 @@ Public Class PageTests
         Assert.Equal("/error/recordnotfound.aspx", response.Headers.Location.OriginalString)
     End Sub
 
+    <Fact>
+    Public Sub ImagesThePageShowsAreServed()
+        AddPassword(listID, "Mail", notes:="Rotated yearly", userID:=userID, permission:="V", expiresAt:=New DateTime(2027, 3, 1))
+        AddPassword(listID, "Web")
+        browser.Open(userID, listID)
+
+        Dim sources As String() = Regex.Matches(browser.Html, "<img [^>]*src=""([^""]+)""").Select(Function(image) image.Groups(1).Value).Distinct().ToArray()
+        Assert.Equal(6, sources.Length)
+        For Each source As String In sources
+            Dim response = browser.Get(New Uri(New Uri("http://127.0.0.1:8080" & PagePath), source).AbsolutePath)
+            Assert.Equal(HttpStatusCode.OK, response.StatusCode)
+            Assert.StartsWith("image/", response.Content.Headers.ContentType.MediaType)
+        Next
+    End Sub
+
     Private Shared Function Mask(row As String) As String
         Return Regex.Match(row, "<div style=""width: 100%;"">\s*(\S*)\s*</div>").Groups(1).Value
     End Function
