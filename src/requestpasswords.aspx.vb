@@ -40,8 +40,8 @@ Public Class passwords_shared_requestpasswords
                 RadGrid1.MasterTableView.GetColumn("Description").Visible = True
                 RadGrid1.MasterTableView.GetColumn("Password").Visible = True
 
-                ' When HideFieldsRequestAccess is empty, HideField returns False, so both columns
-                ' end up hidden.
+                ' When HideFieldsRequestAccess is empty, HideField returns True, so both columns
+                ' stay shown.
                 RadGrid1.MasterTableView.GetColumn("UserName").Visible = HideField("UserName")
                 RadGrid1.MasterTableView.GetColumn("Description").Visible = HideField("Description")
 
@@ -303,7 +303,7 @@ Public Class passwords_shared_requestpasswords
     ''' <summary>
     ''' Returns True to show the field. HideFieldsRequestAccess is read as
     ''' "UserName:Description:Notes" flags, each passed to CBool, for example "True:False:False"
-    ''' hides only UserName. Names other than these three stay shown.
+    ''' hides only UserName. Names other than these three, and all three when it is empty, stay shown.
     ''' </summary>
     Function HideField(ByVal FieldName As String) As Boolean
 
@@ -326,7 +326,7 @@ Public Class passwords_shared_requestpasswords
             End If
 
         Else
-            blnShowField = False
+            blnShowField = True
         End If
 
         Return blnShowField

@@ -142,7 +142,7 @@ Public Class PageTests
     End Sub
 
     <Theory>
-    <InlineData("", "True", False, False, False)>
+    <InlineData("", "True", True, True, True)>
     <InlineData("True:False:False", "True", False, True, True)>
     <InlineData("False:True:False", "True", True, False, True)>
     <InlineData("False:False:True", "True", True, True, False)>
@@ -193,7 +193,7 @@ Public Class PageTests
         For i As Integer = 1 To 12
             AddPassword(listID, "Item " & i.ToString("00"))
         Next
-        browser.Open(userID, listID, "HideFieldsRequestAccess=")
+        browser.Open(userID, listID, "HideFieldsRequestAccess=True:True:False")
 
         browser.PostBack("GridActionsComboBox", "", "GridActionsComboBox", "0")
         Assert.Equal(12, browser.Rows().Length)
