@@ -119,7 +119,7 @@ Public Class PageTests
         Dim sources As String() = Regex.Matches(browser.Html, "<img [^>]*src=""([^""]+)""").Select(Function(image) image.Groups(1).Value).Distinct().ToArray()
         Assert.Equal(6, sources.Length)
         For Each source As String In sources
-            Dim response = browser.Get(New Uri(New Uri("http://127.0.0.1:8080" & PagePath), source).AbsolutePath)
+            Dim response = browser.Get(New Uri(New Uri(SiteAddress & PagePath), source).AbsolutePath)
             Assert.Equal(HttpStatusCode.OK, response.StatusCode)
             Assert.StartsWith("image/", response.Content.Headers.ContentType.MediaType)
         Next

@@ -9,6 +9,7 @@ Imports MySqlConnector
 ''' </summary>
 Public Module Site
 
+    Public Const SiteAddress As String = "http://127.0.0.1:8080"
     Public Const PagePath As String = "/passwords/shared/requestpasswords.aspx"
     Private Const ConnectionString As String = "Server=127.0.0.1;Database=vault;User ID=vault;Password=vault"
     Private lastListID As Integer = New Random().Next(1000, 1000000) * 1000
@@ -66,7 +67,7 @@ End Module
 Public Class Browser
 
     Private ReadOnly client As New HttpClient(New HttpClientHandler With {.AllowAutoRedirect = False, .CookieContainer = New CookieContainer()}) With {
-        .BaseAddress = New Uri("http://127.0.0.1:8080")}
+        .BaseAddress = New Uri(SiteAddress)}
 
     Public Property Html As String = ""
 
