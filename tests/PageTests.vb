@@ -2,7 +2,7 @@ Imports System.Net
 Imports System.Text.RegularExpressions
 Imports Xunit
 
-''' <summary>The jobs of the page (J1-J7 in shared/DESIGN.md) through the running site, then the rules they rest on.</summary>
+''' <summary>The jobs of the page through the running site, then the rules they rest on.</summary>
 Public Class PageTests
 
     Private ReadOnly userID As String = NewUserID()
@@ -16,7 +16,7 @@ Public Class PageTests
     End Sub
 
     <Fact>
-    Public Sub J1_OpensWithTheListNameStylingAndItsPasswords()
+    Public Sub OpensWithTheListNameStylingAndItsPasswords()
         AddPassword(listID, "Mail server")
         AddPassword(listID, "Web server")
         AddPassword(NewListID(), "Other list")
@@ -30,7 +30,7 @@ Public Class PageTests
     End Sub
 
     <Fact>
-    Public Sub J2_RowShowsThePasswordFields()
+    Public Sub RowShowsThePasswordFields()
         AddPassword(listID, "Mail", "S3cret!", "Rotated yearly", userID, "V", New DateTime(2027, 3, 1, 14, 30, 0))
 
         browser.Open(userID, listID)
@@ -48,7 +48,7 @@ Public Class PageTests
     End Sub
 
     <Fact>
-    Public Sub J3_RequestMenuOpensTheRequestScreen()
+    Public Sub RequestMenuOpensTheRequestScreen()
         AddPassword(listID, "Mail")
         browser.Open(userID, listID)
 
@@ -58,7 +58,7 @@ Public Class PageTests
     End Sub
 
     <Fact>
-    Public Sub J4_LayoutComboSavesThePageSize()
+    Public Sub LayoutComboSavesThePageSize()
         AddPasswords(25)
         browser.Open(userID, listID)
         Assert.Equal(10, browser.Rows().Length)
@@ -74,7 +74,7 @@ Public Class PageTests
     End Sub
 
     <Fact>
-    Public Sub J5_GridPagesSortsAndFilters()
+    Public Sub GridPagesSortsAndFilters()
         AddPasswords(25)
         browser.Open(userID, listID)
 
@@ -91,7 +91,7 @@ Public Class PageTests
     End Sub
 
     <Fact>
-    Public Sub J6_ReturnGoesToThePasswordLists()
+    Public Sub ReturnGoesToThePasswordLists()
         browser.Open(userID, listID)
 
         Dim response = browser.PostBack("ReturnButton", "")
@@ -100,7 +100,7 @@ Public Class PageTests
     End Sub
 
     <Fact>
-    Public Sub J7_NoUserOrNoPolicyRedirects()
+    Public Sub NoUserOrNoPolicyRedirects()
         Dim response = browser.Get(PagePath)
         Assert.Equal(HttpStatusCode.Redirect, response.StatusCode)
         Assert.Equal("/login.aspx?ReturnUrl=%2fpasswords%2fshared%2frequestpasswords.aspx", response.Headers.Location.OriginalString)
