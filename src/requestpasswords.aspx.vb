@@ -56,7 +56,7 @@ Public Class passwords_shared_requestpasswords
 
     Protected Sub RadMenu1_ItemClick(ByVal sender As Object, ByVal e As RadMenuEventArgs)
 
-        Dim menuItem As String = e.Item.Value.ToString()
+        Dim menuItem As String = e.Item.Value
         Dim strSplitArray As String()
         Dim stringSeparator As Char()
         ' The menu value packs PasswordID, Title, Description and Permissions joined by "¿" (built
@@ -79,19 +79,15 @@ Public Class passwords_shared_requestpasswords
 
                 Session("RA_Permissions") = "V"
 
-                Dim sb As String = "openRequestScreen();"
-
                 ' Both menu actions register under the same key, so only one openRequestScreen
                 ' call is added per request.
-                ScriptManager.RegisterStartupScript(Me, Me.GetType, "MyJavaScript", sb.ToString, True)
+                ScriptManager.RegisterStartupScript(Me, Me.GetType, "MyJavaScript", "openRequestScreen();", True)
 
             Case "Request 'Modify' Access"
 
                 Session("RA_Permissions") = "M"
 
-                Dim sb As String = "openRequestScreen();"
-
-                ScriptManager.RegisterStartupScript(Me, Me.GetType, "MyJavaScript", sb.ToString, True)
+                ScriptManager.RegisterStartupScript(Me, Me.GetType, "MyJavaScript", "openRequestScreen();", True)
 
 
         End Select
@@ -104,10 +100,10 @@ Public Class passwords_shared_requestpasswords
 
             Dim radButton As RadMenu = e.Item.FindControl("RadMenu1")
 
-            Dim PasswordID As String = DirectCast(DirectCast(e.Item, Telerik.Web.UI.GridDataItem).OwnerTableView.DataKeyValues(e.Item.ItemIndex), Hashtable)("PasswordID").ToString()
-            Dim Title As String = DirectCast(DirectCast(e.Item, Telerik.Web.UI.GridDataItem).OwnerTableView.DataKeyValues(e.Item.ItemIndex), Hashtable)("Title").ToString()
-            Dim Description As String = DirectCast(DirectCast(e.Item, Telerik.Web.UI.GridDataItem).OwnerTableView.DataKeyValues(e.Item.ItemIndex), Hashtable)("Description").ToString()
-            Dim Permissions As String = DirectCast(DirectCast(e.Item, Telerik.Web.UI.GridDataItem).OwnerTableView.DataKeyValues(e.Item.ItemIndex), Hashtable)("Permissions").ToString()
+            Dim PasswordID As String = DirectCast(e.Item.OwnerTableView.DataKeyValues(e.Item.ItemIndex), Hashtable)("PasswordID").ToString()
+            Dim Title As String = DirectCast(e.Item.OwnerTableView.DataKeyValues(e.Item.ItemIndex), Hashtable)("Title").ToString()
+            Dim Description As String = DirectCast(e.Item.OwnerTableView.DataKeyValues(e.Item.ItemIndex), Hashtable)("Description").ToString()
+            Dim Permissions As String = DirectCast(e.Item.OwnerTableView.DataKeyValues(e.Item.ItemIndex), Hashtable)("Permissions").ToString()
 
             Dim menuItem As String = PasswordID & "¿" & Title & "¿" & Description & "¿" & Permissions
 
@@ -116,11 +112,11 @@ Public Class passwords_shared_requestpasswords
 
             'Disable items in the contextual RadMenu for current user's permission
             If Permissions = "V" Then
-                DirectCast(radButton.FindItemByText("Request 'View' Access"), Telerik.Web.UI.ControlItem).Enabled = False
+                radButton.FindItemByText("Request 'View' Access").Enabled = False
             End If
 
             If Permissions = "M" Then
-                DirectCast(radButton.FindItemByText("Request 'Modify' Access"), Telerik.Web.UI.ControlItem).Enabled = False
+                radButton.FindItemByText("Request 'Modify' Access").Enabled = False
             End If
 
             If TypeOf e.Item Is GridDataItem Then
@@ -128,7 +124,7 @@ Public Class passwords_shared_requestpasswords
                 Dim editedItem As GridDataItem = DirectCast(e.Item, GridDataItem)
                 Dim ExpiresAtImage As System.Web.UI.WebControls.Image = editedItem("AccessExpiresAt").FindControl("ExpiresAtImage")
 
-                If DirectCast(editedItem, GridEditableItem).GetDataKeyValue("AccessExpiresAt").ToString() <> "" Then
+                If editedItem.GetDataKeyValue("AccessExpiresAt").ToString() <> "" Then
 
                     ' The user's own culture is preferred. The site CultureInfo is the fallback.
                     ' Both dates use the short date pattern followed by the short time pattern.
@@ -136,13 +132,13 @@ Public Class passwords_shared_requestpasswords
 
                         Dim info As System.Globalization.DateTimeFormatInfo = New System.Globalization.CultureInfo(Session("UserCultureInfo").ToString(), False).DateTimeFormat
                         ExpiresAtImage.ToolTip = "Access will expire at " + _
-                            String.Format("{0:" + info.ShortDatePattern + " " + info.ShortTimePattern + "}", CDate(DirectCast(editedItem, GridEditableItem).GetDataKeyValue("AccessExpiresAt")))
+                            String.Format("{0:" + info.ShortDatePattern + " " + info.ShortTimePattern + "}", CDate(editedItem.GetDataKeyValue("AccessExpiresAt")))
 
                     Else
 
                         Dim info As System.Globalization.DateTimeFormatInfo = New System.Globalization.CultureInfo(Session("CultureInfo").ToString(), False).DateTimeFormat
                         ExpiresAtImage.ToolTip = "Access will expire at " + _
-                            String.Format("{0:" + info.ShortDatePattern + " " + info.ShortTimePattern + "}", CDate(DirectCast(editedItem, GridEditableItem).GetDataKeyValue("AccessExpiresAt")))
+                            String.Format("{0:" + info.ShortDatePattern + " " + info.ShortTimePattern + "}", CDate(editedItem.GetDataKeyValue("AccessExpiresAt")))
 
                     End If
 
@@ -153,8 +149,8 @@ Public Class passwords_shared_requestpasswords
             ' A passive node allows no requests at all, matching the combo box being disabled in
             ' Page_Load.
             If Session("PassiveNode") = True Then
-                DirectCast(radButton.FindItemByText("Request 'View' Access"), Telerik.Web.UI.ControlItem).Enabled = False
-                DirectCast(radButton.FindItemByText("Request 'Modify' Access"), Telerik.Web.UI.ControlItem).Enabled = False
+                radButton.FindItemByText("Request 'View' Access").Enabled = False
+                radButton.FindItemByText("Request 'Modify' Access").Enabled = False
             End If
 
         End If
@@ -169,7 +165,6 @@ Public Class passwords_shared_requestpasswords
 
     Sub QueryPasswordStrengthPolicy(ByVal PasswordStrengthPolicyID As Integer)
 
-        Dim strSQL As String = ""
         Dim dt As New DataTable
 
         Dim drSession As DataRow
@@ -181,7 +176,7 @@ Public Class passwords_shared_requestpasswords
 
         If dt.Rows.Count = 0 Then
 
-            System.Web.HttpContext.Current.Session("FunctionCall") = "Page = " & Page.Request.Url.AbsolutePath & ", Method = " & System.Reflection.MethodBase.GetCurrentMethod.Name.ToString
+            System.Web.HttpContext.Current.Session("FunctionCall") = "Page = " & Page.Request.Url.AbsolutePath & ", Method = " & System.Reflection.MethodBase.GetCurrentMethod.Name
 
             ' Passing False skips the thread abort, so the rest of Page_Load still runs after this
             ' redirect. FunctionCall tells the error page where the lookup failed.
@@ -262,8 +257,7 @@ Public Class passwords_shared_requestpasswords
         ' Put the combo back to its prompt text so the same action can be chosen again.
         GridActionsComboBox.SelectedValue = "Grid Layout Actions..."
 
-        Dim sb As String = "displayPopupMessage('Grid Settings Successfully Saved.');"
-        ScriptManager.RegisterStartupScript(Me, Me.GetType, "runJavaScript", sb.ToString, True)
+        ScriptManager.RegisterStartupScript(Me, Me.GetType, "runJavaScript", "displayPopupMessage('Grid Settings Successfully Saved.');", True)
 
     End Sub
 
