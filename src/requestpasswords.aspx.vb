@@ -98,7 +98,7 @@ Public Class passwords_shared_requestpasswords
 
         If TypeOf e.Item Is GridDataItem Then
 
-            Dim radButton As RadMenu = e.Item.FindControl("RadMenu1")
+            Dim actionsMenu As RadMenu = e.Item.FindControl("RadMenu1")
 
             Dim PasswordID As String = DirectCast(e.Item.OwnerTableView.DataKeyValues(e.Item.ItemIndex), Hashtable)("PasswordID").ToString()
             Dim Title As String = DirectCast(e.Item.OwnerTableView.DataKeyValues(e.Item.ItemIndex), Hashtable)("Title").ToString()
@@ -107,24 +107,24 @@ Public Class passwords_shared_requestpasswords
 
             Dim menuItem As String = PasswordID & "¿" & Title & "¿" & Description & "¿" & Permissions
 
-            radButton.FindItemByText("Request 'View' Access").Value = menuItem
-            radButton.FindItemByText("Request 'Modify' Access").Value = menuItem
+            actionsMenu.FindItemByText("Request 'View' Access").Value = menuItem
+            actionsMenu.FindItemByText("Request 'Modify' Access").Value = menuItem
 
             'Disable items in the contextual RadMenu for current user's permission
             If Permissions = "V" Then
-                radButton.FindItemByText("Request 'View' Access").Enabled = False
+                actionsMenu.FindItemByText("Request 'View' Access").Enabled = False
             End If
 
             If Permissions = "M" Then
-                radButton.FindItemByText("Request 'Modify' Access").Enabled = False
+                actionsMenu.FindItemByText("Request 'Modify' Access").Enabled = False
             End If
 
             If TypeOf e.Item Is GridDataItem Then
 
-                Dim editedItem As GridDataItem = DirectCast(e.Item, GridDataItem)
-                Dim ExpiresAtImage As System.Web.UI.WebControls.Image = editedItem("AccessExpiresAt").FindControl("ExpiresAtImage")
+                Dim dataItem As GridDataItem = DirectCast(e.Item, GridDataItem)
+                Dim ExpiresAtImage As System.Web.UI.WebControls.Image = dataItem("AccessExpiresAt").FindControl("ExpiresAtImage")
 
-                If editedItem.GetDataKeyValue("AccessExpiresAt").ToString() <> "" Then
+                If dataItem.GetDataKeyValue("AccessExpiresAt").ToString() <> "" Then
 
                     ' The user's own culture is preferred. The site CultureInfo is the fallback.
                     ' Both dates use the short date pattern followed by the short time pattern.
@@ -132,13 +132,13 @@ Public Class passwords_shared_requestpasswords
 
                         Dim info As System.Globalization.DateTimeFormatInfo = New System.Globalization.CultureInfo(Session("UserCultureInfo").ToString(), False).DateTimeFormat
                         ExpiresAtImage.ToolTip = "Access will expire at " + _
-                            String.Format("{0:" + info.ShortDatePattern + " " + info.ShortTimePattern + "}", CDate(editedItem.GetDataKeyValue("AccessExpiresAt")))
+                            String.Format("{0:" + info.ShortDatePattern + " " + info.ShortTimePattern + "}", CDate(dataItem.GetDataKeyValue("AccessExpiresAt")))
 
                     Else
 
                         Dim info As System.Globalization.DateTimeFormatInfo = New System.Globalization.CultureInfo(Session("CultureInfo").ToString(), False).DateTimeFormat
                         ExpiresAtImage.ToolTip = "Access will expire at " + _
-                            String.Format("{0:" + info.ShortDatePattern + " " + info.ShortTimePattern + "}", CDate(editedItem.GetDataKeyValue("AccessExpiresAt")))
+                            String.Format("{0:" + info.ShortDatePattern + " " + info.ShortTimePattern + "}", CDate(dataItem.GetDataKeyValue("AccessExpiresAt")))
 
                     End If
 
@@ -149,8 +149,8 @@ Public Class passwords_shared_requestpasswords
             ' A passive node allows no requests at all, matching the combo box being disabled in
             ' Page_Load.
             If Session("PassiveNode") = True Then
-                radButton.FindItemByText("Request 'View' Access").Enabled = False
-                radButton.FindItemByText("Request 'Modify' Access").Enabled = False
+                actionsMenu.FindItemByText("Request 'View' Access").Enabled = False
+                actionsMenu.FindItemByText("Request 'Modify' Access").Enabled = False
             End If
 
         End If
@@ -169,10 +169,10 @@ Public Class passwords_shared_requestpasswords
 
         Dim drSession As DataRow
 
-        Dim StringArrayVariable(0) As String
-        StringArrayVariable(0) = PasswordStrengthPolicyID
+        Dim QueryValues(0) As String
+        QueryValues(0) = PasswordStrengthPolicyID
 
-        dt = PasswordStrengthPolicy.QueryPasswordStrengthPolicy(StringArrayVariable)
+        dt = PasswordStrengthPolicy.QueryPasswordStrengthPolicy(QueryValues)
 
         If dt.Rows.Count = 0 Then
 
