@@ -52,8 +52,7 @@ Namespace ASP
         <DebuggerNonUserCode()>
         Private Function __BuildControl__control2() As LiteralControl
             ' The DOCTYPE is the first markup sent. Only line breaks come before it.
-            Dim lit As New LiteralControl(vbCrLf & vbCrLf & "<!DOCTYPE html>" & vbCrLf & vbCrLf & "<html xmlns=""http://www.w3.org/1999/xhtml"">" & vbCrLf)
-            Return lit
+            Return New LiteralControl(vbCrLf & vbCrLf & "<!DOCTYPE html>" & vbCrLf & vbCrLf & "<html xmlns=""http://www.w3.org/1999/xhtml"">" & vbCrLf)
         End Function
 
         <DebuggerNonUserCode()>
@@ -77,16 +76,14 @@ Namespace ASP
         <DebuggerNonUserCode()>
         Private Function __BuildControl__control5() As LiteralControl
             ' jQuery is loaded before the site library in case that library depends on it.
-            Dim lit As New LiteralControl(vbCrLf &
+            Return New LiteralControl(vbCrLf &
                 "<script type=""text/javascript"" src=""/App_JScript/jquery-1.9.1.min.js""></script>" & vbCrLf &
                 "<script type=""text/javascript"" src=""/App_JScript/cs_library-8000.min.js""></script>" & vbCrLf)
-            Return lit
         End Function
 
         <DebuggerNonUserCode()>
         Private Function __BuildControl__control6() As HtmlTitle
-            Dim pageTitle As New HtmlTitle()
-            Return pageTitle
+            Return New HtmlTitle()
         End Function
 
         <DebuggerNonUserCode()>
@@ -117,7 +114,7 @@ Namespace ASP
 
         <DebuggerNonUserCode()>
         Private Function __BuildControl__control8() As LiteralControl
-            Dim lit As New LiteralControl(vbCrLf &
+            Return New LiteralControl(vbCrLf &
                 "<script type=""text/javascript"">" & vbCrLf &
                 vbCrLf &
                 "    function openRequestScreen() {" & vbCrLf &
@@ -136,7 +133,6 @@ Namespace ASP
                 "        }" & vbCrLf &
                 "    }" & vbCrLf &
                 "</script>" & vbCrLf)
-            Return lit
         End Function
 
         <DebuggerNonUserCode()>
@@ -146,9 +142,8 @@ Namespace ASP
             ' block by its field name.
             RadCodeBlock1 = block
             block.ID = "RadCodeBlock1"
-            Dim lit As LiteralControl = __BuildControl__control8()
             Dim parser As IParserAccessor = block
-            parser.AddParsedSubObject(lit)
+            parser.AddParsedSubObject(__BuildControl__control8())
             Return block
         End Function
 
@@ -172,14 +167,12 @@ Namespace ASP
 
         <DebuggerNonUserCode()>
         Private Function __BuildControl__control9() As LiteralControl
-            Dim lit As New LiteralControl(vbCrLf & "<body>" & vbCrLf & "    ")
-            Return lit
+            Return New LiteralControl(vbCrLf & "<body>" & vbCrLf & "    ")
         End Function
 
         <DebuggerNonUserCode()>
         Private Function __BuildControl__control10() As LiteralControl
-            Dim lit As New LiteralControl(vbCrLf & "    ")
-            Return lit
+            Return New LiteralControl(vbCrLf & "    ")
         End Function
 
         <DebuggerNonUserCode()>
@@ -195,8 +188,7 @@ Namespace ASP
 
         <DebuggerNonUserCode()>
         Private Function __BuildControl__control11() As LiteralControl
-            Dim lit As New LiteralControl(vbCrLf & "    ")
-            Return lit
+            Return New LiteralControl(vbCrLf & "    ")
         End Function
 
         <DebuggerNonUserCode()>
@@ -241,17 +233,15 @@ Namespace ASP
 
         <DebuggerNonUserCode()>
         Private Function __BuildControl__control16() As LiteralControl
-            Dim lit As New LiteralControl(vbCrLf & "    <div id=""outerPageContainer"" class=""outerPageContainer"">" & vbCrLf & "        ")
-            Return lit
+            Return New LiteralControl(vbCrLf & "    <div id=""outerPageContainer"" class=""outerPageContainer"">" & vbCrLf & "        ")
         End Function
 
         <DebuggerNonUserCode()>
         Private Function __BuildControl__control17() As LiteralControl
-            Dim lit As New LiteralControl(vbCrLf &
+            Return New LiteralControl(vbCrLf &
                 "        <div id=""innerPageContainer"" class=""innerPageContainer"" style=""overflow: visible;"">" & vbCrLf &
                 "            <div id=""paddingContainer"" class=""paddingContainer"">" & vbCrLf &
                 "         <div class=""title"">")
-            Return lit
         End Function
 
         <DebuggerNonUserCode()>
@@ -267,7 +257,7 @@ Namespace ASP
 
         <DebuggerNonUserCode()>
         Private Function __BuildControl__control18() As LiteralControl
-            Dim lit As New LiteralControl("&nbsp;Request Access to Passwords</div> " & vbCrLf &
+            Return New LiteralControl("&nbsp;Request Access to Passwords</div> " & vbCrLf &
                 "    <div class=""line"" style=""width: 270px;""></div> " & vbCrLf &
                 "    To request access to individual Passwords, please select the access type you require from the appropriate 'Actions' drop-down menu below, then follow the on-screen instructions." & vbCrLf &
                 "    <br /><br />" & vbCrLf &
@@ -275,7 +265,6 @@ Namespace ASP
                 "    <br /><br />" & vbCrLf &
                 "    " & vbCrLf &
                 "     ")
-            Return lit
         End Function
 
         <DebuggerNonUserCode()>
@@ -297,8 +286,7 @@ Namespace ASP
 
         <DebuggerNonUserCode()>
         Private Function __BuildControl__control19() As LiteralControl
-            Dim lit As New LiteralControl(vbCrLf & "     ")
-            Return lit
+            Return New LiteralControl(vbCrLf & "     ")
         End Function
 
         <DebuggerNonUserCode()>
@@ -314,7 +302,6 @@ Namespace ASP
 
         Public Sub __DataBind__control24(ByVal sender As Object, ByVal e As EventArgs)
             Dim target As DataBoundLiteralControl = CType(sender, DataBoundLiteralControl)
-            Dim Container As GridItem = CType(target.BindingContainer, GridItem)
             target.SetDataBoundString(0, Convert.ToString(Me.Eval("PasswordID"), CultureInfo.CurrentCulture))
         End Sub
 
@@ -473,7 +460,6 @@ Namespace ASP
 
         Public Sub __DataBind__control38(ByVal sender As Object, ByVal e As EventArgs)
             Dim target As DataBoundLiteralControl = CType(sender, DataBoundLiteralControl)
-            Dim Container As GridItem = CType(target.BindingContainer, GridItem)
             ' Me.Eval reads the data item of the row currently binding, so it returns this row's
             ' Title, not the page's.
             target.SetDataBoundString(0, Convert.ToString(HttpUtility.HtmlEncode(Me.Eval("Title")), CultureInfo.CurrentCulture))
@@ -503,7 +489,7 @@ Namespace ASP
             ' The notes icon is hidden if any of these is true: the note is empty, the session
             ' flag "Notes_Visible" is the string "False", or HideField("Notes") returns False.
             ' VB's Or does not short-circuit, so every operand is always evaluated.
-            img.Visible = CBool(IIf(DataBinder.Eval(Container.DataItem, "Notes").ToString() Is DBNull.Value Or DataBinder.Eval(Container.DataItem, "Notes").ToString() = "" Or Session("Notes_Visible") = "False" Or HideField("Notes") = CBool("False"), "false", "true"))
+            img.Visible = CBool(IIf(DataBinder.Eval(Container.DataItem, "Notes").ToString() Is DBNull.Value Or DataBinder.Eval(Container.DataItem, "Notes").ToString() = "" Or Session("Notes_Visible") = "False" Or HideField("Notes") = False, "false", "true"))
         End Sub
 
         <DebuggerNonUserCode()>
@@ -524,7 +510,6 @@ Namespace ASP
 
         Public Sub __DataBind__control42(ByVal sender As Object, ByVal e As EventArgs)
             Dim target As DataBoundLiteralControl = CType(sender, DataBoundLiteralControl)
-            Dim Container As GridItem = CType(target.BindingContainer, GridItem)
             ' The note text is encoded before it goes into the tooltip. A DBNull note gives an
             ' empty tooltip body, because DBNull.ToString() returns "".
             target.SetDataBoundString(0, Convert.ToString(HttpUtility.HtmlEncode(Me.Eval("Notes").ToString()), CultureInfo.CurrentCulture))
@@ -545,9 +530,8 @@ Namespace ASP
             ' The delay is in milliseconds, so the tooltip stays open for 60 seconds unless
             ' dismissed.
             tip.AutoCloseDelay = 60000
-            Dim lit As DataBoundLiteralControl = __BuildControl__control42()
             Dim parser As IParserAccessor = tip
-            parser.AddParsedSubObject(lit)
+            parser.AddParsedSubObject(__BuildControl__control42())
             Return tip
         End Function
 
@@ -676,7 +660,6 @@ Namespace ASP
 
         Public Sub __DataBind__control53(ByVal sender As Object, ByVal e As EventArgs)
             Dim target As DataBoundLiteralControl = CType(sender, DataBoundLiteralControl)
-            Dim Container As GridItem = CType(target.BindingContainer, GridItem)
             target.SetDataBoundString(0, Convert.ToString(HttpUtility.HtmlEncode(Me.Eval("SiteLocation")), CultureInfo.CurrentCulture))
         End Sub
 
@@ -717,7 +700,6 @@ Namespace ASP
 
         Public Sub __DataBind__control57(ByVal sender As Object, ByVal e As EventArgs)
             Dim target As DataBoundLiteralControl = CType(sender, DataBoundLiteralControl)
-            Dim Container As GridItem = CType(target.BindingContainer, GridItem)
             ' CStr throws InvalidCastException when the Password field is DBNull, so every row in
             ' the data source must carry a string here.
             target.SetDataBoundString(0, Convert.ToString(MaskPassword(CStr(Me.Eval("Password"))), CultureInfo.CurrentCulture))
@@ -1016,14 +998,12 @@ Namespace ASP
 
         <DebuggerNonUserCode()>
         Private Function __BuildControl__control78() As LiteralControl
-            Dim lit As New LiteralControl(vbCrLf & "    <div style=""margin-top: 8px;"">" & vbCrLf & "        ")
-            Return lit
+            Return New LiteralControl(vbCrLf & "    <div style=""margin-top: 8px;"">" & vbCrLf & "        ")
         End Function
 
         <DebuggerNonUserCode()>
         Private Function __BuildControl__control79() As LiteralControl
-            Dim lit As New LiteralControl("Return to Password Lists")
-            Return lit
+            Return New LiteralControl("Return to Password Lists")
         End Function
 
         <DebuggerNonUserCode()>
@@ -1035,22 +1015,19 @@ Namespace ASP
             button.CssClass = "stLink"
             ' The return link posts back without running any validators on the page.
             button.CausesValidation = False
-            Dim lit As LiteralControl = __BuildControl__control79()
             Dim parser As IParserAccessor = button
-            parser.AddParsedSubObject(lit)
+            parser.AddParsedSubObject(__BuildControl__control79())
             Return button
         End Function
 
         <DebuggerNonUserCode()>
         Private Function __BuildControl__control80() As LiteralControl
-            Dim lit As New LiteralControl("&nbsp;|&nbsp;" & vbCrLf & "        ")
-            Return lit
+            Return New LiteralControl("&nbsp;|&nbsp;" & vbCrLf & "        ")
         End Function
 
         <DebuggerNonUserCode()>
         Private Function __BuildControl__control81() As LiteralControl
-            Dim lit As New LiteralControl(vbCrLf & "            ")
-            Return lit
+            Return New LiteralControl(vbCrLf & "            ")
         End Function
 
         <DebuggerNonUserCode()>
@@ -1169,8 +1146,7 @@ Namespace ASP
 
         <DebuggerNonUserCode()>
         Private Function __BuildControl__control91() As LiteralControl
-            Dim lit As New LiteralControl(vbCrLf & "        ")
-            Return lit
+            Return New LiteralControl(vbCrLf & "        ")
         End Function
 
         <DebuggerNonUserCode()>
@@ -1190,8 +1166,7 @@ Namespace ASP
 
         <DebuggerNonUserCode()>
         Private Function __BuildControl__control92() As LiteralControl
-            Dim lit As New LiteralControl(vbCrLf & "    </div>" & vbCrLf & "    </div>" & vbCrLf & "            </div>" & vbCrLf & "    ")
-            Return lit
+            Return New LiteralControl(vbCrLf & "    </div>" & vbCrLf & "    </div>" & vbCrLf & "            </div>" & vbCrLf & "    ")
         End Function
 
         <DebuggerNonUserCode()>
@@ -1221,8 +1196,7 @@ Namespace ASP
 
         <DebuggerNonUserCode()>
         Private Function __BuildControl__control93() As LiteralControl
-            Dim lit As New LiteralControl(vbCrLf & "    </div>" & vbCrLf & vbCrLf & "    " & vbCrLf & "    ")
-            Return lit
+            Return New LiteralControl(vbCrLf & "    </div>" & vbCrLf & vbCrLf & "    " & vbCrLf & "    ")
         End Function
 
         <DebuggerNonUserCode()>
@@ -1243,8 +1217,7 @@ Namespace ASP
 
         <DebuggerNonUserCode()>
         Private Function __BuildControl__control94() As LiteralControl
-            Dim lit As New LiteralControl(vbCrLf & "</body>" & vbCrLf & "</html>")
-            Return lit
+            Return New LiteralControl(vbCrLf & "</body>" & vbCrLf & "</html>")
         End Function
 
         <DebuggerNonUserCode()>
