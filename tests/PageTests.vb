@@ -190,9 +190,7 @@ Public Class PageTests
 
     <Fact>
     Public Sub AllRecordsTurnsPagingOffAndHideFieldOverridesSavedColumns()
-        For i As Integer = 1 To 12
-            AddPassword(listID, "Item " & i.ToString("00"))
-        Next
+        AddPasswords(12)
         browser.Open(userID, listID, "HideFieldsRequestAccess=True:True:False")
 
         browser.PostBack("GridActionsComboBox", "", "GridActionsComboBox", "0")
